@@ -129,7 +129,10 @@ Class SelriVio
             Dim srcpic As New Size(CInt(larg / zoom), CInt(haut / zoom))
             Dim srcBmp As New Bitmap(srcpic.Width, srcpic.Height)
             Dim srcgrp As Graphics = Graphics.FromImage(srcBmp)
-            srcgrp.copyFromScreen(CInt(pt0.X - srcpic.Width / 2), CInt(pt0.Y - srcpic.Height / 2), 0, 0, srcpic)
+            ' Only the part on the screen is copied: under X, a copy that runs off the screen's edge fails.
+            Dim src As New Rectangle(CInt(pt0.X - srcpic.Width / 2), CInt(pt0.Y - srcpic.Height / 2), srcpic.Width, srcpic.Height)
+            Dim vis As Rectangle = Rectangle.Intersect(src, SystemInformation.VirtualScreen)
+            srcgrp.copyFromScreen(vis.X, vis.Y, vis.X - src.X, vis.Y - src.Y, vis.Size)
 
 
             Dim dstBmp As New Bitmap(larg, haut)
