@@ -190,11 +190,11 @@ Public Class JobTests
         GetType(TrackBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(quality.reglageq, New Object() {EventArgs.Empty})
     End Sub
 
-    ''' <summary>The first entry of the first quantization table of a JPEG file.</summary>
+    ''' <summary>The first entry of the first quantization table of a JPEG file, of 8 or 16 bits.</summary>
     Friend Shared Function FirstQuantizer(file As String) As Integer
         Dim data = IO.File.ReadAllBytes(file)
-        For i = 0 To data.Length - 6
-            If data(i) = &HFF AndAlso data(i + 1) = &HDB Then Return data(i + 5)
+        For i = 0 To data.Length - 7
+            If data(i) = &HFF AndAlso data(i + 1) = &HDB Then Return If(data(i + 4) >> 4 = 0, data(i + 5), data(i + 5) * 256 + data(i + 6))
         Next
         Return -1
     End Function

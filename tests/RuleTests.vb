@@ -1,0 +1,83 @@
+''' <summary>The rules that the jobs rest on.</summary>
+Public Class RuleTests
+
+    <Fact>
+    Public Sub ZoomIsHeldBetweenPoint3And10()
+        Using p As New Program()
+            p.Pointer(10, 10)
+            p.Run(Sub() JobTests.Wheel(p.Form, 100))
+            Assert.StartsWith("Loupe x 10 ", p.Run(Function() p.Form.Text))
+            p.Run(Sub() JobTests.Wheel(p.Form, -200))
+            Assert.StartsWith("Loupe x .3 ", p.Run(Function() p.Form.Text))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExtensionOfAPathAndItsEncoder()
+        Using p As New Program()
+            Assert.Equal("jpeg", p.Form.extension("/tmp/a.b/image.jpeg"))
+            Assert.Equal("", p.Form.extension("image"))
+            Assert.Equal("TIFF", p.Form.ImageCodecinfo("tif").FormatDescription)
+            Assert.Equal("PNG", p.Form.ImageCodecinfo("png").FormatDescription)
+            ' No encoder knows the extension: the one at index 1.
+            Assert.Equal(Imaging.ImageCodecInfo.GetImageEncoders()(1).Clsid, p.Form.ImageCodecinfo("xyz").Clsid)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QualityFromTheSliderAndAnnulerKeepsIt()
+        Using p As New Program()
+            p.PointerInside()
+            ' Slider at 1: quality 10, which scales 16 by 5000 / 10 percent.
+            p.Click(AddressOf p.Form.SauveEcran.PerformClick)
+            Dim quality = JobTests.QualityDialog()
+            quality.Invoke(Sub() JobTests.Slide(quality, 1))
+            quality.BeginInvoke(New Action(AddressOf quality.OK_Button.PerformClick))
+            Program.WaitFor(Function() Not quality.Visible)
+            Assert.Equal(80, JobTests.FirstQuantizer(p.SaveAs("q1.jpg")))
+            ' Annuler after moving the slider to 10 keeps quality 10.
+            p.PointerInside()
+            p.Click(AddressOf p.Form.SauveEcran.PerformClick)
+            quality = JobTests.QualityDialog()
+            quality.Invoke(Sub()
+                               Assert.Equal(1, quality.reglageq.Value)
+                               JobTests.Slide(quality, 10)
+                           End Sub)
+            quality.BeginInvoke(New Action(AddressOf quality.Cancel_Button.PerformClick))
+            Program.WaitFor(Function() Not quality.Visible)
+            Assert.Equal(80, JobTests.FirstQuantizer(p.SaveAs("q2.jpg")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DocksInPlaceOfABottomOrSideTaskbarAndFloatsBack()
+        Using p As New Program()
+            Dim floating = p.Run(Function() p.Form.Bounds)
+            p.PointerInside()
+            p.Run(Sub()
+                      Dim screen = Windows.Forms.Screen.PrimaryScreen
+                      Dim full = screen.Bounds
+                      ' The taskbar as the screen reports it: a working area that leaves it out.
+                      Dim workarea = GetType(Screen).GetField("workarea", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                      Dim before = workarea.GetValue(screen)
+                      Try
+                          workarea.SetValue(screen, New Rectangle(0, 0, full.Width, full.Height - 40))
+                          p.Form.position.PerformClick()
+                          Assert.Equal(New Rectangle(0, full.Height - 40, full.Width, 40), p.Form.Bounds)
+                          p.Form.flotancre.PerformClick()
+                          Assert.Equal(floating, p.Form.Bounds)
+
+                          workarea.SetValue(screen, New Rectangle(60, 0, full.Width - 60, full.Height))
+                          p.Form.position.PerformClick()
+                          Assert.Equal(New Rectangle(0, 0, 60, full.Height), p.Form.Bounds)
+                          Assert.Equal(New Point(5, 50), p.Form.position.Location)
+                          p.Form.flotancre.PerformClick()
+                          Assert.Equal(floating, p.Form.Bounds)
+                          Assert.Equal(New Point(50, 5), p.Form.position.Location)
+                      Finally
+                          workarea.SetValue(screen, before)
+                      End Try
+                  End Sub)
+        End Using
+    End Sub
+End Class
