@@ -10,6 +10,7 @@ Friend NotInheritable Class Program
     Public ReadOnly Form As Global.SelriVio.SelriVio
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrivio-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly finished As New ManualResetEventSlim()
+    Private failure As Exception
 
     ' Every start runs on this one thread: Mono's X11 driver sends some messages to the thread that first
     ' opened the display.
@@ -33,11 +34,16 @@ Friend NotInheritable Class Program
         starts.Add(Sub()
                        Try
                            GetType(Global.SelriVio.SelriVio).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}})
+                       Catch e As Exception
+                           failure = e
                        Finally
                            finished.Set()
                        End Try
                    End Sub)
-        Form = WaitFor(Function() Application.OpenForms.OfType(Of Global.SelriVio.SelriVio).FirstOrDefault(Function(f) f.scrute.Enabled AndAlso Not before.Contains(f)))
+        Form = WaitFor(Function()
+                           If failure IsNot Nothing Then Throw New InvalidOperationException("The program stopped", failure)
+                           Return Application.OpenForms.OfType(Of Global.SelriVio.SelriVio).FirstOrDefault(Function(f) f.scrute.Enabled AndAlso Not before.Contains(f))
+                       End Function)
     End Sub
 
     Public Shared Function WaitFor(Of T)(find As Func(Of T)) As T
