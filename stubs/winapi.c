@@ -1,6 +1,7 @@
 /* Stand-in for the Windows DLLs user32 and kernel32, which an X display does not have: only the six
    functions that the program declares, with the widths of its Declare lines (VB Long is 64 bits,
    Integer 32, Boolean a 4-byte BOOL). Mono reaches it through the dllmap of App.config. */
+#include <errno.h>
 #include <stdint.h>
 #include <time.h>
 #include <X11/Xlib.h>
@@ -42,7 +43,7 @@ int32_t GetAsyncKeyState(int64_t vKey)
 void Sleep(int64_t dwMilliseconds)
 {
     struct timespec t = { dwMilliseconds / 1000, (dwMilliseconds % 1000) * 1000000L };
-    nanosleep(&t, NULL);
+    while (nanosleep(&t, &t) == -1 && errno == EINTR);
 }
 
 /* An X display has no system menu: each window gets a count of the seven entries of a standard one. */
