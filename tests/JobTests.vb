@@ -113,8 +113,7 @@ Public Class JobTests
                                Slide(quality, 3)
                                Assert.Equal("Qualité de sauvegarde Jpeg :  3 / 10", quality.infq.Text)
                            End Sub)
-            quality.BeginInvoke(New Action(AddressOf quality.OK_Button.PerformClick))
-            Program.WaitFor(Function() Not quality.Visible)
+            Close(quality, quality.OK_Button)
             ' libjpeg scales the first entry of its luminance table, 16, by 5000 / 30 percent.
             Assert.Equal(27, FirstQuantizer(p.SaveAs("q.jpg")))
         End Using
@@ -183,6 +182,12 @@ Public Class JobTests
         dlg.BeginInvoke(New Action(Sub() Program.Press(dlg, "Help")))
         Return Program.Dialog(Of Global.SelriVio.qualdlg)()
     End Function
+
+    ''' <summary>Presses a button of the quality dialog; returns once the dialog is gone.</summary>
+    Friend Shared Sub Close(quality As Global.SelriVio.qualdlg, button As Button)
+        quality.BeginInvoke(New Action(AddressOf button.PerformClick))
+        Program.WaitFor(Function() Not quality.Visible)
+    End Sub
 
     ''' <summary>Moves the quality slider as a drag does.</summary>
     Friend Shared Sub Slide(quality As Global.SelriVio.qualdlg, value As Integer)

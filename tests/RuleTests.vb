@@ -30,8 +30,7 @@ Public Class RuleTests
             p.Click(AddressOf p.Form.SauveEcran.PerformClick)
             Dim quality = JobTests.QualityDialog()
             quality.Invoke(Sub() JobTests.Slide(quality, 1))
-            quality.BeginInvoke(New Action(AddressOf quality.Cancel_Button.PerformClick))
-            Program.WaitFor(Function() Not quality.Visible)
+            JobTests.Close(quality, quality.Cancel_Button)
             ' Still quality 100, whose tables hold only ones; 1 would have given 10, and 80 there.
             Assert.Equal(1, JobTests.FirstQuantizer(p.SaveAs("q.jpg")))
         End Using
