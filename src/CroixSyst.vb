@@ -18,7 +18,7 @@ Public Sub New(ByVal hwnd As Integer, ByVal sText As String, ByVal IDMenu As Sho
        
     End Sub
 
-    Public Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As Long) As Integer
+    Public Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As Integer) As Integer
     Public Declare Function RemoveMenu Lib "user32" (ByVal hMenu As Integer, ByVal nPosition As Integer, ByVal wFlags As Integer) As Integer
 
     ' obtient poignee menu systeme

@@ -10,8 +10,8 @@ Class SelriVio
     '"Extension" des APIs windows
     Declare Function GetCursorPos Lib "User32" (ByRef lpPoint As Point) As Integer
 
-    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Long) As Integer
-    Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
+    Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Dim Active As Boolean = True 'Fonctionne-t-on en continu ?
     Dim Hors As Boolean = True 'Sensé représenter l'état extérieurre
@@ -138,8 +138,11 @@ Class SelriVio
             Dim dstBmp As New Bitmap(larg, haut)
             Dim dstgrp As Graphics = Graphics.FromImage(dstBmp)
             dstgrp.DrawImage(srcBmp, 0, 0, larg, haut)
-            ' The background gets its own copy, because dstBmp is disposed just below.
+            ' The background gets its own copy, because dstBmp is disposed just below; the copy it
+            ' replaces is disposed.
+            Dim ancienne As Image = Me.BackgroundImage
             Me.BackgroundImage = dstBmp.Clone
+            If ancienne IsNot Nothing Then ancienne.Dispose()
 
             srcBmp.Dispose()
             dstBmp.Dispose()
@@ -263,6 +266,8 @@ Class SelriVio
                 grp = Graphics.FromImage(bmp)
                 grp.CopyFromScreen(wa.Left, wa.Top, 0, 0, wa.Size)
                 bmp.Save(sauvedlg.FileName, icn, EncParmsV)
+                grp.Dispose()
+                bmp.Dispose()
             End If
         End If
 

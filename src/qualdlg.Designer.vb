@@ -85,7 +85,7 @@ Partial Class qualdlg
         Me.infq.Name = "infq"
         Me.infq.Size = New System.Drawing.Size(262, 16)
         Me.infq.TabIndex = 4
-        Me.infq.Text = "Qualité de sauvegarde Jpeg : 10 / 10"
+        Me.infq.Text = "Qualité de sauvegarde Jpeg :  5 / 10"
         '
         'qualdlg
         '

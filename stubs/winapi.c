@@ -1,6 +1,6 @@
 /* Stand-in for the Windows DLLs user32 and kernel32, which an X display does not have: only the six
-   functions that the program declares, with the widths of its Declare lines (VB Long is 64 bits,
-   Integer 32, Boolean a 4-byte BOOL). Mono reaches it through the dllmap of App.config. */
+   functions that the program declares, with the widths of its Declare lines (VB Integer is 32 bits,
+   Boolean a 4-byte BOOL). Mono reaches it through the dllmap of App.config. */
 #include <errno.h>
 #include <stdint.h>
 #include <time.h>
@@ -29,7 +29,7 @@ int32_t GetCursorPos(POINT *point)
 }
 
 /* Negative while the key is down, read from the X server's keyboard state; letters only. */
-int32_t GetAsyncKeyState(int64_t vKey)
+int32_t GetAsyncKeyState(int32_t vKey)
 {
     Display *dpy = display();
     char keys[32];
@@ -40,7 +40,7 @@ int32_t GetAsyncKeyState(int64_t vKey)
     return code && (keys[code / 8] & (1 << (code % 8))) ? -32768 : 0;
 }
 
-void Sleep(int64_t dwMilliseconds)
+void Sleep(int32_t dwMilliseconds)
 {
     struct timespec t = { dwMilliseconds / 1000, (dwMilliseconds % 1000) * 1000000L };
     while (nanosleep(&t, &t) == -1 && errno == EINTR);
@@ -64,7 +64,7 @@ int32_t GetSystemMenu(int32_t hwnd, int32_t bRevert)
     return i + 1;
 }
 
-int32_t GetMenuItemCount(int64_t hMenu)
+int32_t GetMenuItemCount(int32_t hMenu)
 {
     return hMenu > 0 && hMenu <= used ? menus[hMenu - 1].count : -1;
 }

@@ -45,6 +45,10 @@ Public Class JobTests
                   End Sub)
             p.PointerInside()
             Assert.True(p.Run(Function() p.Form.SauveEcran.Visible AndAlso p.Form.position.Visible AndAlso p.Form.quitter.Visible))
+            ' The next tick's image takes the place of this one, which is disposed.
+            Dim last = p.Run(Function() p.Form.BackgroundImage)
+            p.Pointer(20, 20)
+            Assert.Throws(Of ArgumentException)(Function() last.Width)
         End Using
     End Sub
 

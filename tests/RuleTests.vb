@@ -31,6 +31,10 @@ Public Class RuleTests
             Dim quality = JobTests.QualityDialog()
             quality.Invoke(Sub() JobTests.Slide(quality, 1))
             JobTests.Close(quality, quality.Cancel_Button)
+            ' Opened again, the label reads the kept quality, as the slider does.
+            quality = JobTests.QualityDialog()
+            quality.Invoke(Sub() Assert.Equal("Qualité de sauvegarde Jpeg :  10 / 10", quality.infq.Text))
+            JobTests.Close(quality, quality.Cancel_Button)
             ' Still quality 100, whose tables hold only ones; 1 would have given 10, and 80 there.
             Assert.Equal(1, JobTests.FirstQuantizer(p.SaveAs("q.jpg")))
         End Using
