@@ -60,7 +60,6 @@ int32_t GetSystemMenu(int32_t hwnd, int32_t bRevert)
         menus[used].hwnd = hwnd;
         menus[used++].count = 7;
     }
-    if (bRevert) { menus[i].count = 7; return 0; }
     return i + 1;
 }
 

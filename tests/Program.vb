@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' The program started as mono starts it, through its entry point (My.Application), with what a user does
 ''' to it: the real pointer, the keys of the X server, its modal dialogs.
