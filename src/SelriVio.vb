@@ -396,7 +396,7 @@ Class SelriVio
         quitter_Click(sender, e)
     End Sub
 
-    Private Sub flotancr_Click(sender As System.Object, e As System.EventArgs) _
+    Private Sub flotancre_Click(sender As System.Object, e As System.EventArgs) _
        Handles flotancre.Click
         position_Click(sender, New EventArgs)
     End Sub

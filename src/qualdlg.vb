@@ -10,7 +10,7 @@ Public Class qualdlg
         Me.Close()
     End Sub
 
-    Private Sub reglageq_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles reglageq.ValueChanged
+    Private Sub reglageq_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles reglageq.ValueChanged
         ' Value stays within 1 to 10 (Minimum 1, default Maximum 10); Str$ adds a leading space,
         ' giving "Jpeg :  7 / 10".
         infq.Text = "Qualité de sauvegarde Jpeg : " + Str$(reglageq.Value) + " / 10"
