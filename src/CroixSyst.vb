@@ -6,7 +6,7 @@ Public Sub New(ByVal hwnd As Integer, ByVal sText As String, ByVal IDMenu As Sho
 
        
     Dim Res As Integer
-    Dim hmenu As Integer = GetSystemMenu(hwnd, 0) '  obtient poignee menu systeme
+    Dim hmenu As Integer = GetSystemMenu(hwnd, False) '  obtient poignee menu systeme
     Dim Count As Integer = GetMenuItemCount(hmenu)
    
      

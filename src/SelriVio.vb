@@ -93,9 +93,8 @@ Class SelriVio
         ptmem = pt
 
 
-        ' 83 is the virtual-key code of "S"; a negative result means the key is down right now,
-        ' whichever window has focus.
-        If GetAsyncKeyState(83) < 0 Then
+        ' A negative result means the "S" key is down right now, whichever window has focus.
+        If GetAsyncKeyState(Keys.S) < 0 Then
             ' The timer stays off while the dialog is open, since DoEvents in the tick could
             ' otherwise start a second save.
             scrute.Enabled = False
