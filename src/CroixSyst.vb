@@ -5,15 +5,14 @@ Public Class CroixSyst
 Public Sub New(ByVal hwnd As Integer, ByVal sText As String, ByVal IDMenu As Short)
 
        
-    Dim Res As Integer
     Dim hmenu As Integer = GetSystemMenu(hwnd, False) '  obtient poignee menu systeme
     Dim Count As Integer = GetMenuItemCount(hmenu)
    
      
     ' Last entry goes first: removing position Count - 2 first would shift the last entry down to
     ' that position, leaving Count - 1 past the end of the menu.
-    Res = RemoveMenu(hmenu, Count - 1, MF_REMOVE Or MF_BYPOSITION)
-    Res = RemoveMenu(hmenu, Count - 2, MF_REMOVE Or MF_BYPOSITION)
+    RemoveMenu(hmenu, Count - 1, MF_REMOVE Or MF_BYPOSITION)
+    RemoveMenu(hmenu, Count - 2, MF_REMOVE Or MF_BYPOSITION)
 
        
     End Sub
@@ -23,7 +22,7 @@ Public Sub New(ByVal hwnd As Integer, ByVal sText As String, ByVal IDMenu As Sho
 
     ' obtient poignee menu systeme
 
-    Private Declare Function GetSystemMenu Lib "user32" Alias "GetSystemMenu" (ByVal hwnd As Integer, ByVal bRevert As Boolean) As Integer
+    Private Declare Function GetSystemMenu Lib "user32" (ByVal hwnd As Integer, ByVal bRevert As Boolean) As Integer
 
     Public Const MF_BYPOSITION As Integer = &H400 '  paramètre état menu options
     Public Const MF_REMOVE As Integer = &H1000 '  paramètre état menu options

@@ -53,7 +53,7 @@ Class SelriVio
         If Hors Then
             ' Each wheel notch moves the zoom by exactly 0.1 whatever the size of Delta, then it
             ' is held between 0.3 and 10.
-            zoom += CDbl(e.Delta) / (10 * Math.Abs(e.Delta))
+            zoom += e.Delta / (10 * Math.Abs(e.Delta))
             If zoom < 0.3 Then zoom = 0.3
             If zoom > 10 Then zoom = 10
 
@@ -61,7 +61,7 @@ Class SelriVio
 
         Else
             If Height>20 Then
-                Dim ratio As Double = CDbl(Width)/CDBl(Height)
+                Dim ratio As Double = Width / Height
                 Height += e.Delta / Math.Abs(e.Delta)
                 Width = ratio * Height
             End If
@@ -216,7 +216,7 @@ Class SelriVio
         sauvedlg.OverwritePrompt = True
 
         If sauvedlg.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel Then
-            Dim icn As System.Drawing.Imaging.ImageCodecInfo = ImageCodecinfo([extension](sauvedlg.FileName))
+            Dim icn As System.Drawing.Imaging.ImageCodecInfo = ImageCodecinfo(extension(sauvedlg.FileName))
             Dim EncParmsV As New Imaging.EncoderParameters(1)
             Dim qpr As System.Drawing.Imaging.Encoder
             Dim EncParm As System.Drawing.Imaging.EncoderParameter
@@ -285,8 +285,7 @@ Class SelriVio
             ' This is a substring match, so the first encoder whose extension list contains the
             ' text wins, e.g. "TIF" matches "*.TIF;*.TIFF".
             If InStr(codecs(Ic).FilenameExtension.ToUpper, ext.ToUpper) > 0 Then
-                codec = codecs(Ic)
-                Return codec
+                Return codecs(Ic)
             End If
         Next
         Return codec
