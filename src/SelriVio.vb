@@ -125,11 +125,11 @@ Class SelriVio
         If larg > 0 And haut > 0 Then
             ' The area copied is the client size divided by the zoom, centred on the cursor:
             ' 390x69 at zoom 3 takes 130x23 and stretches it back to 390x69.
-            Dim srcpic As New Size(CInt(larg / zoom), CInt(haut / zoom))
-            Dim srcBmp As New Bitmap(srcpic.Width, srcpic.Height)
+            Dim srcTaille As New Size(CInt(larg / zoom), CInt(haut / zoom))
+            Dim srcBmp As New Bitmap(srcTaille.Width, srcTaille.Height)
             Dim srcgrp As Graphics = Graphics.FromImage(srcBmp)
             ' Only the part on the screen is copied: under X, a copy that runs off the screen's edge fails.
-            Dim src As New Rectangle(CInt(pt0.X - srcpic.Width / 2), CInt(pt0.Y - srcpic.Height / 2), srcpic.Width, srcpic.Height)
+            Dim src As New Rectangle(CInt(pt0.X - srcTaille.Width / 2), CInt(pt0.Y - srcTaille.Height / 2), srcTaille.Width, srcTaille.Height)
             Dim vis As Rectangle = Rectangle.Intersect(src, SystemInformation.VirtualScreen)
             srcgrp.copyFromScreen(vis.X, vis.Y, vis.X - src.X, vis.Y - src.Y, vis.Size)
 
@@ -216,7 +216,7 @@ Class SelriVio
         sauvedlg.OverwritePrompt = True
 
         If sauvedlg.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel Then
-            Dim icn As System.Drawing.Imaging.ImageCodecInfo = ImageCodecinfo(extension(sauvedlg.FileName))
+            Dim icn As System.Drawing.Imaging.ImageCodecInfo = encodeur(extension(sauvedlg.FileName))
             Dim EncParmsV As New Imaging.EncoderParameters(1)
             Dim qpr As System.Drawing.Imaging.Encoder
             Dim EncParm As System.Drawing.Imaging.EncoderParameter
@@ -272,7 +272,7 @@ Class SelriVio
 
 
     End Sub
-    Function ImageCodecinfo(ByVal ext As String) As System.Drawing.Imaging.ImageCodecInfo
+    Function encodeur(ByVal ext As String) As System.Drawing.Imaging.ImageCodecInfo
         'Donner l'encoder qui supporte une extension
         '(On peut l'adapter pour ne pas confondre TIFF et GIF)
         Dim codecs() As System.Drawing.Imaging.ImageCodecInfo = _

@@ -17,9 +17,9 @@ Public Class RuleTests
         Using p As New Program()
             Assert.Equal("jpeg", p.Form.extension("/tmp/a.b/image.jpeg"))
             Assert.Equal("", p.Form.extension("image"))
-            Assert.Equal("TIFF", p.Form.ImageCodecinfo("tif").FormatDescription)
+            Assert.Equal("TIFF", p.Form.encodeur("tif").FormatDescription)
             ' No encoder knows the extension: the one at index 1.
-            Assert.Equal(Imaging.ImageCodecInfo.GetImageEncoders()(1).Clsid, p.Form.ImageCodecinfo("xyz").Clsid)
+            Assert.Equal(Imaging.ImageCodecInfo.GetImageEncoders()(1).Clsid, p.Form.encodeur("xyz").Clsid)
         End Using
     End Sub
 
