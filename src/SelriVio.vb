@@ -27,7 +27,7 @@ Class SelriVio
     Dim comp As Integer = 100
     Dim coul As Long = 256
 
-    Private Sub me_Load (sender As system.object,  e As system.eventargs)  _
+    Private Sub me_Load(sender As System.Object, e As System.EventArgs) _
            Handles MyBase.Load
 
         ' Str puts a leading space before a positive number, and the zoom is shown with one
@@ -77,7 +77,7 @@ Class SelriVio
         GetCursorPos(pt)
 
         ' Strict comparisons, so a cursor on the window's edge pixel counts as outside.
-        Hors = Not ((pt.X > Me.Left And pt.X < Me.right) And (pt.Y > Me.Top And pt.Y < Me.bottom))
+        Hors = Not ((pt.X > Me.Left And pt.X < Me.Right) And (pt.Y > Me.Top And pt.Y < Me.Bottom))
 
         SauveEcran.Visible = Not (Hors)
         position.Visible = Not (Hors)
@@ -131,7 +131,7 @@ Class SelriVio
             ' Only the part on the screen is copied: under X, a copy that runs off the screen's edge fails.
             Dim src As New Rectangle(CInt(pt0.X - srcTaille.Width / 2), CInt(pt0.Y - srcTaille.Height / 2), srcTaille.Width, srcTaille.Height)
             Dim vis As Rectangle = Rectangle.Intersect(src, SystemInformation.VirtualScreen)
-            srcgrp.copyFromScreen(vis.X, vis.Y, vis.X - src.X, vis.Y - src.Y, vis.Size)
+            srcgrp.CopyFromScreen(vis.X, vis.Y, vis.X - src.X, vis.Y - src.Y, vis.Size)
 
 
             Dim dstBmp As New Bitmap(larg, haut)
@@ -150,11 +150,11 @@ Class SelriVio
 
             If curseur.Checked Then
                 pointeur.Width = CInt(24 * zoom)
-                pointeur.height = CInt(24 * zoom)
+                pointeur.Height = CInt(24 * zoom)
                 ' The top-left corner of the arrow image sits at the client centre, where the
                 ' cursor point lands; its size follows the zoom, 72 px at zoom 3.
-                pointeur.left = CInt(larg / 2)
-                pointeur.top = CInt(haut / 2)
+                pointeur.Left = CInt(larg / 2)
+                pointeur.Top = CInt(haut / 2)
 
             End If
         End If
