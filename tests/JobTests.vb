@@ -4,7 +4,7 @@
 Public Class JobTests
 
     <Fact>
-    Public Sub J1_StartOpensTheFloatingLoupe()
+    Public Sub StartOpensTheFloatingLoupe()
         Using p As New Program()
             p.Run(Sub()
                       Assert.Equal(FormBorderStyle.Sizable, p.Form.FormBorderStyle)
@@ -24,7 +24,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J2_MagnifiesWhatIsUnderThePointer()
+    Public Sub MagnifiesWhatIsUnderThePointer()
         Using p As New Program()
             Dim red = p.Run(Function()
                                 Dim f As New Form With {.FormBorderStyle = FormBorderStyle.None, .BackColor = Color.Red,
@@ -53,7 +53,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_WheelZoomsOutsideAndResizesInside()
+    Public Sub WheelZoomsOutsideAndResizesInside()
         Using p As New Program()
             p.Pointer(10, 10)
             p.Run(Sub() Wheel(p.Form, 1))
@@ -68,7 +68,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_SKeySavesTheZoneInTheFormatOfTheExtension()
+    Public Sub SKeySavesTheZoneInTheFormatOfTheExtension()
         Using p As New Program()
             Dim floating = p.Run(Function() p.Form.Bounds)
             p.Pointer(10, 10)
@@ -93,7 +93,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J5_ScreenButtonSavesTheWorkingAreaAfterASecond()
+    Public Sub ScreenButtonSavesTheWorkingAreaAfterASecond()
         Using p As New Program()
             p.PointerInside()
             p.Click(AddressOf p.Form.SauveEcran.PerformClick)
@@ -107,7 +107,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J6_HelpSetsTheJpegQuality()
+    Public Sub HelpSetsTheJpegQuality()
         Using p As New Program()
             p.PointerInside()
             p.Click(AddressOf p.Form.SauveEcran.PerformClick)
@@ -124,7 +124,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J7_AnchorDocksAndFloatsBack()
+    Public Sub AnchorDocksAndFloatsBack()
         Using p As New Program()
             Dim floating = p.Run(Function() p.Form.Bounds)
             p.PointerInside()
@@ -144,7 +144,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J8_PointerShowsInTheLoupe()
+    Public Sub PointerShowsInTheLoupe()
         Using p As New Program()
             p.Pointer(10, 10)
             p.Run(Sub() p.Form.curseur.PerformClick())
@@ -160,7 +160,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J9_QuitClosesTheProgram()
+    Public Sub QuitClosesTheProgram()
         Using p As New Program()
             ' A real click, which the timer's tick takes in through DoEvents.
             Dim quitter = p.Run(Function() p.Form.RectangleToScreen(p.Form.quitter.Bounds))
