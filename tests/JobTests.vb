@@ -35,10 +35,11 @@ Public Class JobTests
             ' The red window ends at x = 300: the 130 px taken around x = 280 start at 215, so red fills the
             ' first (300 - 215) x 3 = 255 px of the loupe.
             p.Pointer(280, 200)
+            ' Until the red window is drawn, as it may not be yet at the first start, the loupe shows the screen before it.
+            Program.WaitFor(Function() p.Run(Function() DirectCast(p.Form.BackgroundImage, Bitmap).GetPixel(240, 34).ToArgb() = Color.Red.ToArgb()))
             p.Run(Sub()
                       Assert.Equal("Loupe x 3 (roulette) - Capture  390x 69px (touche ""S"")", p.Form.Text)
                       Dim image = DirectCast(p.Form.BackgroundImage, Bitmap)
-                      Assert.Equal(Color.Red.ToArgb(), image.GetPixel(240, 34).ToArgb())
                       Assert.NotEqual(Color.Red.ToArgb(), image.GetPixel(270, 34).ToArgb())
                       Assert.False(p.Form.SauveEcran.Visible)
                       red.Close()
