@@ -26,20 +26,27 @@ Public Class JobTests
     <Fact>
     Public Sub MagnifiesWhatIsUnderThePointer()
         Using p As New Program()
-            Dim red = p.Run(Function()
+            ' Mono can lose every paint of a window opened just after a first start: it is opened again until it paints.
+            Dim red As Form
+            Dim painted As New ManualResetEventSlim()
+            Do
+                red = p.Run(Function()
                                 Dim f As New Form With {.FormBorderStyle = FormBorderStyle.None, .BackColor = Color.Red,
                                                         .StartPosition = FormStartPosition.Manual, .Bounds = New Rectangle(100, 100, 200, 200)}
+                                AddHandler f.Paint, Sub() painted.Set()
                                 f.Show()
                                 Return f
                             End Function)
+                If painted.Wait(2000) Then Exit Do
+                p.Run(AddressOf red.Close)
+            Loop
             ' The red window ends at x = 300: the 130 px taken around x = 280 start at 215, so red fills the
             ' first (300 - 215) x 3 = 255 px of the loupe.
             p.Pointer(280, 200)
-            ' Until the red window is drawn, as it may not be yet at the first start, the loupe shows the screen before it.
-            Program.WaitFor(Function() p.Run(Function() DirectCast(p.Form.BackgroundImage, Bitmap).GetPixel(240, 34).ToArgb() = Color.Red.ToArgb()))
             p.Run(Sub()
                       Assert.Equal("Loupe x 3 (roulette) - Capture  390x 69px (touche ""S"")", p.Form.Text)
                       Dim image = DirectCast(p.Form.BackgroundImage, Bitmap)
+                      Assert.Equal(Color.Red.ToArgb(), image.GetPixel(240, 34).ToArgb())
                       Assert.NotEqual(Color.Red.ToArgb(), image.GetPixel(270, 34).ToArgb())
                       Assert.False(p.Form.SauveEcran.Visible)
                       red.Close()
